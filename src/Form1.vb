@@ -40,12 +40,14 @@ Public Class Form1
 
         Conn.Open()
 
-        ' Only rows still at Status 0 that have a receipt become 1, so running it again on the
-        ' same database changes nothing more.
-        cmd = New OleDbCommand("UPDATE tblVatSubmissions SET tblVatSubmissions.Status = 1 WHERE (((tblVatSubmissions.Status)=0) AND ((tblVatSubmissions.Receipt_Id) Is Not Null));", Conn)
-        cmd.ExecuteNonQuery()
-
-        Conn.Close()
+        Try
+            ' Only rows still at Status 0 that have a receipt become 1, so running it again on the
+            ' same database changes nothing more.
+            cmd = New OleDbCommand("UPDATE tblVatSubmissions SET tblVatSubmissions.Status = 1 WHERE (((tblVatSubmissions.Status)=0) AND ((tblVatSubmissions.Receipt_Id) Is Not Null));", Conn)
+            cmd.ExecuteNonQuery()
+        Finally
+            Conn.Close()
+        End Try
 
     End Function
 
@@ -99,7 +101,11 @@ Public Class Form1
     Private Sub btFindSync_Click(sender As Object, e As EventArgs) Handles btFindSync.Click
         Try
 
-            UpdateDB("Provider=Microsoft.Jet.OleDB.4.0;Data Source=" & LocateDB() & ";Jet OLEDB:System database=c:\maxshare\Gmax.mdw;User ID=<user id>;Password=<password>")
+            ' A cancelled dialog gives no file name: nothing is updated.
+            Dim DBPath As String = LocateDB()
+            If DBPath = "" Then Exit Sub
+
+            UpdateDB("Provider=Microsoft.Jet.OleDB.4.0;Data Source=" & DBPath & ";Jet OLEDB:System database=c:\maxshare\Gmax.mdw;User ID=<user id>;Password=<password>")
             MsgBox("Vat dates have been updated ", vbOKOnly, "Dates Updated")
 
         Catch

@@ -1,6 +1,7 @@
 Imports System.IO
 Imports System.Reflection
 Imports Mono.Data.Sqlite
+Imports Mono.Unix
 
 ' Runs in a working folder laid out as stubs/start lays out the Max install.
 Public Class SyncTests
@@ -71,10 +72,34 @@ Public Class SyncTests
 
     End Sub
 
+    ' An empty file has no tblVatSubmissions: the update fails, and the file must not stay open.
     <Fact>
-    Public Sub FindSyncWithNoFilePickedFails()
+    Public Sub FindSyncClosesTheDatabaseWhenTheUpdateFails()
 
-        Assert.ThrowsAny(Of Exception)(Sub() FindSync(""))
+        File.WriteAllText("C:/MaxShare/Other.mdb", "")
+
+        Assert.ThrowsAny(Of Exception)(Sub() FindSync("C:\MaxShare\Other.mdb"))
+        Assert.DoesNotContain(Path.GetFullPath("C:/MaxShare/Other.mdb"), Directory.GetFiles("/proc/self/fd").Select(AddressOf UnixPath.TryReadLink))
+
+    End Sub
+
+    ' Cancels each window that the click opens, as a user would, and keeps their titles.
+    <Fact>
+    Public Sub FindSyncCancelledShowsNoError()
+
+        Dim Form As New Form1
+        Dim Shown As New List(Of String)
+        Dim Canceller As New Timer With {.Interval = 500, .Enabled = True}
+        AddHandler Canceller.Tick, Sub()
+                                       Dim Dialog As Form = Application.OpenForms(Application.OpenForms.Count - 1)
+                                       If Dialog IsNot Form Then Shown.Add(Dialog.Text) : Dialog.DialogResult = DialogResult.Cancel
+                                   End Sub
+
+        Form.Show()
+        CType(Form.Controls("btFindSync"), Button).PerformClick()
+        Canceller.Dispose()
+
+        Assert.Equal({"Find Database"}, Shown)
 
     End Sub
 
