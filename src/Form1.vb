@@ -65,12 +65,7 @@ Public Class Form1
 
         OpenFileDialog1.RestoreDirectory = True
 
-        If OpenFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            Dim TestStr As String
-
-            TestStr = OpenFileDialog1.FileName
-
-        End If
+        OpenFileDialog1.ShowDialog()
 
         Return OpenFileDialog1.FileName
 
