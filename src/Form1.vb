@@ -76,8 +76,6 @@ Public Class Form1
 
         Dim doc As XDocument = XDocument.Load("C:\Program Files (x86)\Max\Programs\gmaxsetup.xml")
 
-        doc.Descendants("DatabaseConnection")
-
         ' Every DatabaseConnection element that is a child of any element is taken, and its text
         ' is used as a full OLE DB connection string.
         Dim elems As List(Of XElement) = doc.Descendants().Elements("DatabaseConnection").ToList
